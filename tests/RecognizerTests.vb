@@ -1,0 +1,31 @@
+Imports PetriNet
+Imports Xunit
+
+Public Class RecognizerTests
+    ''' <summary>Fires the recognizer, lets it hear the phrase and runs the message loop until it is done.</summary>
+    Private Shared Function Outcome(ByVal heard As String) As PNEngine
+        Dim engine As New PNEngine()
+        engine.LogTrace = False
+        engine.loadFromFile(PNEngineTests.DataFile("erkenner.ped"))
+        CType(engine.getTransition("frage"), PNSpracherkenner).Timeout = 400
+        engine.evalFeuerbereiteTransitionen()
+        engine.doExecute()
+        If heard IsNot Nothing Then engine.TheEar.RecoContext.Hear(heard)
+        Dim until As DateTime = DateTime.Now.AddSeconds(10)
+        While engine.isExecuting AndAlso DateTime.Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        End While
+        Assert.False(engine.isExecuting)
+        Assert.Equal(0, engine.Marken("start"))
+        Return engine
+    End Function
+
+    <Fact>
+    Public Sub TheHeardCommandChoosesTheSlot()
+        Dim engine As PNEngine = Outcome("Licht an bitte")
+        Assert.Equal(1, engine.Marken("licht"))
+        Assert.Equal(1, Outcome("Fenster zu").Marken("unbekannt"))
+        Assert.Equal(1, Outcome(Nothing).Marken("leer"))
+    End Sub
+End Class
