@@ -66,7 +66,7 @@ Partial Public Class mainForm
     Public regelungstechnik As New ArrayList
     Public petrinetze As New ArrayList
     Private _firstActivation As Boolean = True
-    Private Shadows theVoice As SpVoice = Nothing
+    Public theVoice As Speaker = Nothing
     ''' <summary>
     ''' Both file name fields start as "Neu" rather than Nothing, so string checks on them never
     ''' meet a null reference.
