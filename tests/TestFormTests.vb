@@ -4,6 +4,10 @@ Imports Xunit
 Public Class TestFormTests
     Private Shared Sub RunToTheEnd(ByVal form As TestForm)
         form.ButtonRun.PerformClick()
+        Pump(form)
+    End Sub
+
+    Private Shared Sub Pump(ByVal form As TestForm)
         Dim until As DateTime = DateTime.Now.AddSeconds(10)
         While form.engine.isExecuting AndAlso DateTime.Now < until
             Application.DoEvents()
@@ -30,6 +34,24 @@ Public Class TestFormTests
             RunToTheEnd(form)
             Assert.Equal(1, form.engine.Marken("ungleichgewicht"))
             Assert.True(form.CheckBoxUngleichgewicht.Checked)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub AbortStopsARunningNet()
+        Using form As New TestForm()
+            form.Show()
+            form.engine.loadFromFile(PNEngineTests.DataFile("schleife.ped"))
+            form.CheckBoxGewicht.Checked = True
+            form.ButtonRun.PerformClick()
+            For i As Integer = 1 To 20
+                Application.DoEvents()
+            Next
+            Assert.True(form.engine.isExecuting)
+            form.ButtonAbort.PerformClick()
+            Pump(form)
+            Assert.False(form.engine.isExecuting)
+            Assert.True(form.engine.StepCounter < 100000)
         End Using
     End Sub
 End Class
