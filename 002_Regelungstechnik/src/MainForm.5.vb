@@ -317,7 +317,9 @@ Partial Public Class mainForm
 	Private Sub StartupShieldTimer_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartupShieldTimer.Tick
 		' Stopping first makes the tick run only once.
 		Me.StartupShieldTimer.Stop()
-		Me.startupShield.Close()
+		' Dispose, not Close: the tick may come while a warning box of MainForm_Load is open,
+		' and Mono ignores Close on the splash that the box has disabled.
+		Me.startupShield.Dispose()
 		Me.startupShield = Nothing
 	End Sub
 #End Region

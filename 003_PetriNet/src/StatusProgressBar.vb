@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Shows a ProgressBar inside one panel of a StatusBar. borderWidth is the gap in pixels kept
 ''' between the bar and the panel's edges. Resize fits the bar to the panel again after the
-''' status bar has changed its size.
+''' status bar has changed its size; the bar is also fitted whenever its owner-drawn panel is drawn.
 ''' </summary>
 Public Class StatusProgressBar
     Private ReadOnly bar As ProgressBar
@@ -17,9 +17,14 @@ Public Class StatusProgressBar
 
         bar.Anchor = AnchorStyles.Top Or AnchorStyles.Left
         bar.Parent = statusBar
+        AddHandler statusBar.DrawItem, AddressOf StatusBarDrawItem
         Resize()
         bar.Visible = True
         bar.BringToFront()
+    End Sub
+
+    Private Sub StatusBarDrawItem(ByVal sender As Object, ByVal e As StatusBarDrawItemEventArgs)
+        If e.Panel Is statusBar.Panels(panelIndex) Then Resize()
     End Sub
 
     Public Sub Resize()
