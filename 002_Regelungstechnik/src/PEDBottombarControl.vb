@@ -147,7 +147,7 @@ Public Class PEDBottombarControl
             Dim filename As String = SaveFileDialog_Log.FileName
             Dim path As String = Me.SaveFileDialog_Log.FileName()
             ' Keeps only the directory, so the next dialog opens there.
-            path = path.Substring(0, path.LastIndexOf("\"))
+            path = path.Substring(0, path.LastIndexOfAny("\/".ToCharArray()))
             PEDClient.Properties.setPropertyString("PREF_PETRINETZ_WORKING_LOG_PATH", path)
             Me.SaveLogImplementation(filename)
         End If

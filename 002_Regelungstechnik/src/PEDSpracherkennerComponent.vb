@@ -646,8 +646,8 @@ Public Class PEDSpracherkennerComponent
 
 				Dim fileName As String = CType(Editor, PEDGraphicEditorControl).pedClient.Properties.getPropertyString("APP_WORKING_PREFERENCES_PATH")
 				' The grammar file is looked up in the folder of the preferences path: everything
-				' after its last backslash is replaced by GrammerFile.
-				fileName = fileName.Substring(0, fileName.LastIndexOf("\"))
+				' after its last backslash (or slash) is replaced by GrammerFile.
+				fileName = fileName.Substring(0, fileName.LastIndexOfAny("\/".ToCharArray()))
 				fileName = fileName & "\" & GrammerFile
 				Try ' inaktives Grammer-File(Feld) mit Inhalt füllen + aktivieren
 					Dim appendName As String = CType(Editor, PEDGraphicEditorControl).pedClient.Properties.getPropertyString("APP_WORKING_DIRECTORY") & GrammerFile
