@@ -706,6 +706,8 @@ Public Class PEDManager
             ' so no other timer tick runs meanwhile.
             t.isFiring = True
             Editor.Refresh()
+            ' Under X the painting stays buffered through the sleep; disposing a Graphics sends it.
+            Editor.CreateGraphics().Dispose()
             Thread.Sleep(_animationInterval)
             t.isFiring = False
             Editor.Refresh()
