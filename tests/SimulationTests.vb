@@ -148,4 +148,15 @@ Public Class SimulationTests
         Assert.Equal(1, Stelle(Heard("Fenster zu"), "unbekannt").Marken)
         Assert.Equal(1, Stelle(Heard(Nothing), "leer").Marken)
     End Sub
+
+    <Fact>
+    Public Sub TheGrammarFileIsLoadedFromBesideTheNet()
+        Dim ped As PEDForm = Netz()
+        ped.Properties.setPropertyString("APP_WORKING_PREFERENCES_PATH", PNEngineTests.DataFile("netz.pep"))
+        Dim frage As PEDSpracherkennerComponent = CType(ped.Editor.getGraphicComponent("frage", Nothing), PEDSpracherkennerComponent)
+        frage.GrammerFile = "grammatik.xml"
+        frage.initSpracherkennung(ped.Manager)
+        Assert.False(ped.mainApp.theEar.RecoContext.Paused)
+        Assert.Equal({"licht an", "licht aus"}, CType(ped.mainApp.theEar.Grammar, SpeechLib.SpeechRecoGrammar).RuleList(0).Phrases)
+    End Sub
 End Class
