@@ -39,5 +39,16 @@ Public Class PEDContentPanel
         Me.AutoScrollPosition = newPosition
     End Sub
 
+    ' Mono's own ScrollControlIntoView counts the place of a control inside a child twice and
+    ' scrolls past the end. Like Windows, this scrolls only as far as needed to show the control.
+    Public Shadows Sub ScrollControlIntoView(ByVal activeControl As Control)
+        Dim r As Rectangle = RectangleToClient(activeControl.RectangleToScreen(activeControl.ClientRectangle))
+        Dim dx As Integer = Math.Max(0, r.Right - ClientSize.Width)
+        Dim dy As Integer = Math.Max(0, r.Bottom - ClientSize.Height)
+        dx = Math.Min(dx, r.Left)
+        dy = Math.Min(dy, r.Top)
+        If dx <> 0 OrElse dy <> 0 Then ScrollDelta(dx, dy)
+    End Sub
+
 
 End Class
