@@ -294,7 +294,7 @@ Partial Public Class PEDForm
         ' is read from Ampel.peg and the drawing from Ampel.ped. The stored path must contain
         ' a dot, otherwise LastIndexOf gives -1 and Substring throws.
         propDocumentPath = pedFilePath.Substring(0, pedFilePath.LastIndexOf("."))
-        pedFilePath = pedFilePath.Substring(0, pedFilePath.LastIndexOf("\"))
+        pedFilePath = pedFilePath.Substring(0, pedFilePath.LastIndexOfAny("\/".ToCharArray()))
 
         loadGeomProperties(propDocumentPath + ".peg")
         Editor.LoadGraphic(propDocumentPath + ".ped")
@@ -355,7 +355,7 @@ Partial Public Class PEDForm
             propDocumentPath = propDocumentPath.Substring(0, propDocumentPath.LastIndexOf("."))
 
             Dim pedFilePath As String = SaveFileDialog_PED.FileName
-            pedFilePath = pedFilePath.Substring(0, pedFilePath.LastIndexOf("\"))
+            pedFilePath = pedFilePath.Substring(0, pedFilePath.LastIndexOfAny("\/".ToCharArray()))
 
             props.setPropertyString("APP_WORKING_PREFERENCES_PATH", propDocumentPath + ".pep")
             props.setPropertyString("APP_WORKING_GEOMPREFERENCES_PATH", propDocumentPath + ".peg")
@@ -390,7 +390,7 @@ Partial Public Class PEDForm
             GeomProperties.savePropertiesXML(propDocumentPath + ".peg")
 
             Dim pedFilePath As String = props.getPropertyString("APP_WORKING_PREFERENCES_PATH")
-            pedFilePath = pedFilePath.Substring(0, pedFilePath.LastIndexOf("\"))
+            pedFilePath = pedFilePath.Substring(0, pedFilePath.LastIndexOfAny("\/".ToCharArray()))
 
             Editor.SaveGraphic(propDocumentPath + ".ped")
 
@@ -1754,7 +1754,7 @@ Partial Public Class PEDForm
             propDocumentPath = propDocumentPath.Substring(0, propDocumentPath.LastIndexOf("."))
             Dim pedPropPath As String = SaveFileDialog_PED.FileName
 
-            pedPropPath = pedPropPath.Substring(0, pedPropPath.LastIndexOf("\"))
+            pedPropPath = pedPropPath.Substring(0, pedPropPath.LastIndexOfAny("\/".ToCharArray()))
             ' The folder becomes the start folder of the next export.
             props.setPropertyString("PREF_PETRINETZ_WORKING_GRAPHIC_PATH", pedPropPath)
 
