@@ -65,6 +65,7 @@ Public Class EditorFilesTests
         Directory.CreateDirectory(Dir)
         Dim peg As String = Path.Combine(Dir, "c.peg")
         File.WriteAllText(peg, "<properties><Integer key=""PED_WINDOW_STATE"">2</Integer></properties>")
+        File.WriteAllText(Path.Combine(Dir, "c.ped"), "")
         Dim f As PEDForm = OpenNet(Path.Combine(Dir, "c.pep"), peg)
         Assert.Equal(80, f.SideBar.StructureControl.grid.Cols(0).Width)
         Assert.Equal(70, f.SideBar.StructureControl.grid.Cols(1).Width)
