@@ -28,4 +28,15 @@ Public Class RecognizerTests
         Assert.Equal(1, Outcome("Fenster zu").Marken("unbekannt"))
         Assert.Equal(1, Outcome(Nothing).Marken("leer"))
     End Sub
+
+    <Fact>
+    Public Sub AGrammarFileIsLoadedFromBesideTheNet()
+        Dim engine As New PNEngine()
+        engine.loadFromFile(PNEngineTests.DataFile("erkenner.ped"))
+        Dim frage As PNSpracherkenner = CType(engine.getTransition("frage"), PNSpracherkenner)
+        frage.GrammerFile = "grammatik.xml"
+        frage.initSpracherkennung()
+        Assert.False(engine.TheEar.RecoContext.Paused)
+        Assert.Equal({"licht an", "licht aus"}, CType(engine.TheEar.Grammar, SpeechLib.SpeechRecoGrammar).RuleList(0).Phrases)
+    End Sub
 End Class

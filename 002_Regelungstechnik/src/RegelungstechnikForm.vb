@@ -130,7 +130,7 @@ Public Class RegelungstechnikForm
         Dim wPath As String = Properties.getPropertyString("APP_WORKING_PREFERENCES_PATH")
         ' The path must contain a "."; otherwise LastIndexOf gives -1 and Substring throws.
         geomPrefFilePath = wPath.Substring(0, wPath.LastIndexOf("."))
-        wPath = wPath.Substring(0, wPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
+        wPath = wPath.Substring(0, wPath.LastIndexOfAny("\/".ToCharArray()))
 
         loadGeomProperties(geomPrefFilePath + ".rtg")
         ' The flags are set after loading so that file contents cannot leave them set, and each
@@ -170,7 +170,7 @@ Public Class RegelungstechnikForm
             Dim filePath As String = SaveFileDialog_Regelkreis.FileName
             Dim geomPrefFilePath As String = filePath.Substring(0, filePath.LastIndexOf("."))
             Dim wPath As String = SaveFileDialog_Regelkreis.FileName
-            wPath = wPath.Substring(0, wPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
+            wPath = wPath.Substring(0, wPath.LastIndexOfAny("\/".ToCharArray()))
             props.setPropertyString("APP_WORKING_PREFERENCES_PATH", geomPrefFilePath + ".rtp")
             props.setPropertyString("APP_WORKING_GEOMPREFERENCES_PATH", geomPrefFilePath + ".rtg")
             Return saveImplementation()
@@ -199,7 +199,7 @@ Public Class RegelungstechnikForm
             GeomProperties.savePropertiesXML(geomPrefFilePath + ".rtg")
 
             Dim wPath As String = props.getPropertyString("APP_WORKING_PREFERENCES_PATH")
-            wPath = wPath.Substring(0, wPath.LastIndexOf(IO.Path.DirectorySeparatorChar))
+            wPath = wPath.Substring(0, wPath.LastIndexOfAny("\/".ToCharArray()))
             setDirty(False)
             setNewFile(False)
             success = True

@@ -202,7 +202,7 @@ Public Sub initSpracherkennung()
             Dim grammarFile As String
             grammarFile = Engine.FileName
             ' The grammar file name is taken relative to the folder of the net's file.
-            grammarFile = grammarFile.Substring(0, grammarFile.LastIndexOf("\"))
+            grammarFile = grammarFile.Substring(0, grammarFile.LastIndexOfAny("\/".ToCharArray()))
             grammarFile = grammarFile + "\" + GrammerFile
             Try
                 grammar = rContext.CreateGrammar(1)
