@@ -26,4 +26,22 @@ Public Class PrintTests
         Assert.Contains(doc.Pages(4), Function(i) i.Kind = "Rectangle" AndAlso i.Bounds.Location = New PointF(805 - 670, 1205 - 1000))
     End Sub
 
+    <Fact>
+    Public Sub StepLogPrintsItsRowsUnderTheCaptionsWithTheTextColumnWidened()
+        Dim bar As New PEDBottombarControl
+        bar.LogGrid.Rows.Add()
+        bar.LogGrid(1, 0) = "1"
+        bar.LogGrid(1, 1) = "T1"
+        bar.LogGrid(1, 2) = "Start"
+
+        Dim doc As C1PrintDocument = bar.documentRenderer(False, 60, 0, 60, 20)
+
+        Dim texts As String() = doc.Pages(0).FindAll(Function(i) i.Kind = "Text").ConvertAll(Function(i) i.Text).ToArray()
+        Assert.Equal(New String() {"Schritt", "Transition ID", "Bezeichnung", "1", "T1", "Start"}, texts)
+        ' The text column counts as 500 wide beside the two 85 wide ones, then gets its 112 back.
+        Dim cell As RenderedItem = doc.Pages(0).Find(Function(i) i.Kind = "Text" AndAlso i.Text = "Start")
+        Assert.Equal(doc.BodyAreaSize.Width * 500 / 670, cell.Bounds.Width + 4, 2)
+        Assert.Equal(112, bar.LogGrid.Cols(2).Width)
+    End Sub
+
 End Class

@@ -146,6 +146,8 @@ Namespace C1.Win.C1FlexGrid
 
         Default Public Property Item(ByVal row As Integer, ByVal col As Integer) As Object
             Get
+                ' The header row holds the column captions.
+                If row = 0 Then Return _cols(col).Caption
                 Return _rows(row).GetData(col)
             End Get
             Set(ByVal value As Object)
