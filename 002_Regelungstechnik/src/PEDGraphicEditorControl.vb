@@ -108,8 +108,9 @@ Partial Public Class PEDGraphicEditorControl
         End Get
         Set(ByVal Value As Point)
             ' Setting the puk also scrolls the content so the puk is in view. That is how the
-            ' view follows new components and mouse drags.
-            _mousePuk.Location = Value
+            ' view follows new components and mouse drags. The size is set to zero again here,
+            ' because a window toolkit may have grown it to 1x1, and so it would catch the clicks.
+            _mousePuk.Bounds = New Rectangle(Value, Size.Empty)
             If Not pedClient Is Nothing AndAlso Not pedClient.Content Is Nothing Then
                 pedClient.Content.ScrollControlIntoView(_mousePuk)
             End If
