@@ -711,11 +711,11 @@ Public Class PEDEigenschaftenControl
         Dim IsOk As Boolean = True
         If e1 = DialogResult.OK Then
             filename = OpenFileDialogGrammer.FileName
-            ' Appending "data" before cutting at the last backslash yields the working directory
+            ' Appending "data" before cutting at the last \ or / yields the working directory
             ' both when the setting ends in "\" and when it names a file. "C:\w\" and "C:\w\p.cfg"
             ' both give "C:\w".
             pfad = PEDClient.Properties.getPropertyString("APP_WORKING_PREFERENCES_PATH") + "data"
-            pfad = pfad.Substring(0, pfad.LastIndexOf("\"))
+            pfad = pfad.Substring(0, pfad.LastIndexOfAny("\/".ToCharArray()))
             ' StartsWith here compares with the current culture and is case-sensitive, so a chosen
             ' path that differs only in letter case is rejected.
             If filename.StartsWith(pfad) Then
