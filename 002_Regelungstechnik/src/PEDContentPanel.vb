@@ -40,9 +40,10 @@ Public Class PEDContentPanel
     End Sub
 
     ' Mono's own ScrollControlIntoView counts the place of a control inside a child twice and
-    ' scrolls past the end. Like Windows, this scrolls only as far as needed to show the control.
+    ' scrolls past the end. Like Windows, this scrolls only as far as needed to show the control;
+    ' its place is taken from its parent, since a control of no size has no window to ask.
     Public Shadows Sub ScrollControlIntoView(ByVal activeControl As Control)
-        Dim r As Rectangle = RectangleToClient(activeControl.RectangleToScreen(activeControl.ClientRectangle))
+        Dim r As Rectangle = RectangleToClient(activeControl.Parent.RectangleToScreen(activeControl.Bounds))
         Dim dx As Integer = Math.Max(0, r.Right - ClientSize.Width)
         Dim dy As Integer = Math.Max(0, r.Bottom - ClientSize.Height)
         dx = Math.Min(dx, r.Left)
