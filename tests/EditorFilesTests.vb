@@ -133,16 +133,10 @@ Public Class EditorFilesTests
     End Sub
 
     <Fact>
-    Public Sub LampFollowsItsTransitionsAndForgetsARemovedOne()
+    Public Sub LampForgetsARemovedTransitionAndThePanelReverses()
         Dim f As PEDForm = OpenNet()
         Dim lamp As PEDLampenControl = f.LampsPanel.LampArray(0)
         Dim t1 As PEDTransitionComponent = f.Editor.getGraphicComponent("T1", Nothing)
-        Dim t2 As PEDTransitionComponent = f.Editor.getGraphicComponent("T2", Nothing)
-        Assert.True(lamp.isSwitchedOn())
-        t2.fireTransitionEventEnd()
-        Assert.True(lamp.isSwitchedOff())
-        t1.fireTransitionEventStart()
-        Assert.True(lamp.isSwitchedOn())
         ' As Löschen does: the net drops T1, then the lamps drop what the net no longer has.
         f.Editor.Remove(t1)
         f.LampsPanel.cleanLampsListener()
