@@ -41,6 +41,7 @@ Public Class EditorFilesTests
         Dim g As PEDForm = OpenNet(Path.Combine(Dir, "a.pep"), Path.Combine(Dir, "a.peg"))
         Assert.Equal("Petri-Netz - Neu", g.Text)
         Assert.Equal(66, g.SideBar.StructureControl.grid.Cols(0).Width)
+        Assert.Equal(f.SideBar.Size, g.SideBar.Size)
         SaveAs(g, "b")
         Dim expected As String = File.ReadAllText(PNEngineTests.DataFile("ampel.ped"))
         Assert.Equal(expected, File.ReadAllText(Path.Combine(Dir, "a.ped")))

@@ -34,6 +34,7 @@ Partial Public Class PEDForm
         'PEDForm
         '
         Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.AutoScale = False
         Me.ClientSize = New System.Drawing.Size(680, 581)
         Me.Name = "PEDForm"
         Me.Text = "PEDForm"
