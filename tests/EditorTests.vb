@@ -124,6 +124,7 @@ Public Class EditorTests
         Click(600, 400) : Click(c.X, c.Y) : Click(c.X, c.Y)
         Click(500, 100)
         Assert.Same(t2, p.EndGraphicComponent)
+        Assert.False(ped.SideBar.StructureControl.containsGraphicComponent(endPt))
         Assert.Equal(PEDMode.Auswahl, ed.pedMode)
     End Sub
 

@@ -1396,6 +1396,7 @@ Partial Public Class PEDGraphicEditorControl
 #Region " PFADPUNKTE ENTFERNEN "
     Public Overrides Sub doRemovePathEndPointStart(ByVal e As MouseEventArgs, ByVal pc As GraphicPathComponent, ByVal ppc As GraphicPathPointComponent)
         MyBase.doRemovePathEndPointStart(e, pc, ppc)
+        pedClient.SideBar.StructureControl.removeGraphicComponent(ppc, True)
         ' After the base step, the connection tool that matches the path type is switched on
         ' through the main window's command, so the toolbar shows the current mode.
         Select Case CType(pc, PEDPathComponent).Type
@@ -1411,6 +1412,7 @@ Partial Public Class PEDGraphicEditorControl
 
     Public Overrides Sub doRemovePathStartPointStart(ByVal e As MouseEventArgs, ByVal pc As GraphicPathComponent, ByVal ppc As GraphicPathPointComponent)
         MyBase.doRemovePathStartPointStart(e, pc, ppc)
+        If Not ppc.StartPoint Then pedClient.SideBar.StructureControl.removeGraphicComponent(ppc, True)
         Select Case CType(pc, PEDPathComponent).Type
             Case PEDPathType.Normal
                 pedClient.mainApp.C1Command_PetriNetz_Verbindungen.PerformClick()
