@@ -40,19 +40,14 @@ Namespace SpeechLib
         Sub WaitUntilDone(ByVal msTimeout As UInteger)
     End Interface
 
-    ''' <summary>Writes each spoken text to standard output.</summary>
+    ''' <summary>Writes each spoken text to standard output; rate and volume do not apply there.</summary>
     Public Class SpVoice
         Implements ISpVoice
 
-        Public Rate As Integer
-        Public Volume As UShort = 100
-
         Public Sub SetRate(ByVal RateAdjust As Integer) Implements ISpVoice.SetRate
-            Rate = RateAdjust
         End Sub
 
         Public Sub SetVolume(ByVal usVolume As UShort) Implements ISpVoice.SetVolume
-            Volume = usVolume
         End Sub
 
         Public Sub Speak(ByVal pwcs As String, ByVal dwFlags As UInteger, ByRef pulStreamNumber As UInteger) Implements ISpVoice.Speak
@@ -157,8 +152,6 @@ Namespace SpeechLib
         Implements ISpeechRecoGrammar, ISpeechGrammarRules
 
         Public ReadOnly RuleList As New List(Of SpeechGrammarRule)
-        Public Committed As Boolean
-        Public DictationActive As Boolean
 
         Public ReadOnly Property Rules() As ISpeechGrammarRules Implements ISpeechRecoGrammar.Rules
             Get
@@ -169,20 +162,16 @@ Namespace SpeechLib
         Public Function Add(ByVal RuleName As String, ByVal Attributes As SpeechRuleAttributes, Optional ByVal RuleId As Integer = 0) As ISpeechGrammarRule Implements ISpeechGrammarRules.Add
             Dim rule As New SpeechGrammarRule(RuleName)
             RuleList.Add(rule)
-            Committed = False
             Return rule
         End Function
 
         Public Sub Commit() Implements ISpeechGrammarRules.Commit
-            Committed = True
         End Sub
 
         Public Sub DictationSetState(ByVal State As SpeechRuleState) Implements ISpeechRecoGrammar.DictationSetState
-            DictationActive = (State = SpeechRuleState.SGDSActive)
         End Sub
 
         Public Sub DictationUnload() Implements ISpeechRecoGrammar.DictationUnload
-            DictationActive = False
         End Sub
 
         Public Sub CmdLoadFromFile(ByVal FileName As String, Optional ByVal LoadOption As SpeechLoadOption = SpeechLoadOption.SLOStatic) Implements ISpeechRecoGrammar.CmdLoadFromFile
@@ -194,7 +183,6 @@ Namespace SpeechLib
                     rule.AddWordTransition(Nothing, node.InnerText.Trim())
                 Next
             Next
-            Committed = True
         End Sub
 
         Public Sub CmdSetRuleState(ByVal Name As String, ByVal State As SpeechRuleState) Implements ISpeechRecoGrammar.CmdSetRuleState
@@ -214,7 +202,6 @@ Namespace SpeechLib
 
         Public EventInterests As SpeechRecoEvents
         Public Paused As Boolean
-        Public ReadOnly Grammars As New List(Of SpeechRecoGrammar)
         Private ReadOnly context As SynchronizationContext = SynchronizationContext.Current
         Private streamNumber As Integer
 
@@ -233,9 +220,7 @@ Namespace SpeechLib
         End Sub
 
         Public Function CreateGrammar(Optional ByVal GrammarId As Object = 0) As ISpeechRecoGrammar
-            Dim grammar As New SpeechRecoGrammar()
-            Grammars.Add(grammar)
-            Return grammar
+            Return New SpeechRecoGrammar()
         End Function
 
         Public Sub Pause()
