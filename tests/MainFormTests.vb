@@ -17,13 +17,6 @@ Public Class MainFormTests
         End Try
     End Sub
 
-    Private Shared Sub Pump(ByVal done As Func(Of Boolean))
-        Dim until As DateTime = DateTime.Now.AddSeconds(5)
-        While Not done() AndAlso DateTime.Now < until
-            Application.DoEvents()
-        End While
-    End Sub
-
     Private Shared Function SaveNet(ByVal form As mainForm, ByVal pepPath As String) As PEDForm
         Dim ped As PEDForm = form.PEDStarten()
         ped.Properties.setPropertyString("APP_WORKING_PREFERENCES_PATH", pepPath)
@@ -40,7 +33,7 @@ Public Class MainFormTests
                                form.Show()
                                Dim shield As StartupShieldForm = form.startupShield
                                Assert.True(shield.Visible)
-                               Pump(Function() form.startupShield Is Nothing)
+                               WaitFor(Function() form.startupShield Is Nothing)
                                Assert.True(shield.IsDisposed)
 
                                Dim defaults As PropertiesManager = New DefaultValues().writeDefaultInitValues()
@@ -110,7 +103,7 @@ Public Class MainFormTests
 
                                form.PetriNetzÖffnenFName = Path.Combine(dir, "a")
                                form.TimerPetriNetzÖffnen.Start()
-                               Pump(Function() Not form.TimerPetriNetzÖffnen.Enabled)
+                               WaitFor(Function() Not form.TimerPetriNetzÖffnen.Enabled)
                                Assert.Equal(2, form.petrinetze.Count)
                                Assert.Same(first, form.ActiveMdiChild)
 
@@ -120,7 +113,7 @@ Public Class MainFormTests
                                Next
                                form.PetriNetzÖffnenFName = Path.Combine(dir, "c")
                                form.TimerPetriNetzÖffnen.Start()
-                               Pump(Function() Not form.TimerPetriNetzÖffnen.Enabled)
+                               WaitFor(Function() Not form.TimerPetriNetzÖffnen.Enabled)
                                Assert.Equal(3, form.petrinetze.Count)
                            End Using
                        End Sub)

@@ -11,12 +11,7 @@ Public Class RecognizerTests
         engine.evalFeuerbereiteTransitionen()
         engine.doExecute()
         If heard IsNot Nothing Then engine.TheEar.RecoContext.Hear(heard)
-        Dim until As DateTime = DateTime.Now.AddSeconds(10)
-        While engine.isExecuting AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Assert.False(engine.isExecuting)
+        WaitFor(Function() Not engine.isExecuting)
         Assert.Equal(0, engine.Marken("start"))
         Return engine
     End Function

@@ -22,14 +22,6 @@ Public Class SimulationTests
         Return String.Join(" ", ped.Manager.FeuerbereiteTransitionen.Cast(Of GraphicComponent).Select(Function(t) t.ID))
     End Function
 
-    Private Shared Sub WaitFor(ByVal done As Func(Of Boolean))
-        Dim until As DateTime = DateTime.Now.AddSeconds(10)
-        While Not done() AndAlso DateTime.Now < until
-            Application.DoEvents()
-            Threading.Thread.Sleep(10)
-        End While
-        Assert.True(done())
-    End Sub
 
     <Fact>
     Public Sub StepFiresByTheArcRulesAndStopPutsTheTokensBack()

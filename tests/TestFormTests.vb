@@ -4,14 +4,7 @@ Imports Xunit
 Public Class TestFormTests
     Private Shared Sub RunToTheEnd(ByVal form As TestForm)
         form.ButtonRun.PerformClick()
-        Pump(form)
-    End Sub
-
-    Private Shared Sub Pump(ByVal form As TestForm)
-        Dim until As DateTime = DateTime.Now.AddSeconds(10)
-        While form.engine.isExecuting AndAlso DateTime.Now < until
-            Application.DoEvents()
-        End While
+        WaitFor(Function() Not form.engine.isExecuting)
     End Sub
 
     <Fact>
@@ -49,8 +42,7 @@ Public Class TestFormTests
             Next
             Assert.True(form.engine.isExecuting)
             form.ButtonAbort.PerformClick()
-            Pump(form)
-            Assert.False(form.engine.isExecuting)
+            WaitFor(Function() Not form.engine.isExecuting)
             Assert.True(form.engine.StepCounter < 100000)
         End Using
     End Sub
