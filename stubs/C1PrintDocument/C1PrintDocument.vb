@@ -50,34 +50,35 @@ Namespace C1.C1PrintDocument
         End Sub
 
         Friend Sub Draw(ByVal g As Graphics)
-            Dim pen As New Pen(Line.Color, CSng(Line.Width))
-            Dim fill As New SolidBrush(FillColor)
-            Select Case Kind
-                Case "Line"
-                    g.DrawLine(pen, Points(0), Points(1))
-                Case "Rectangle"
-                    g.FillRectangle(fill, Bounds)
-                    g.DrawRectangle(pen, Bounds.X, Bounds.Y, Bounds.Width, Bounds.Height)
-                Case "Ellipse"
-                    g.FillEllipse(fill, Bounds)
-                    g.DrawEllipse(pen, Bounds)
-                Case "Polygon"
-                    g.FillPolygon(fill, Points)
-                    g.DrawPolygon(pen, Points)
-                Case "Text"
-                    Dim format As New StringFormat
-                    If Align = AlignHorzEnum.Center Then format.Alignment = StringAlignment.Center
-                    If Bounds.Height > 0 Then
-                        ' A table cell: one line, cut off at its width.
-                        format.FormatFlags = StringFormatFlags.NoWrap
-                        format.Trimming = StringTrimming.EllipsisCharacter
-                    End If
-                    ' Mono puts DrawString's text at the wrong place on a printer page, while
-                    ' paths land right. The font size goes from points to hundredths of an inch.
-                    Dim path As New GraphicsPath
-                    path.AddString(Text, Font.FontFamily, CInt(Font.Style), Font.SizeInPoints * 100 / 72, Bounds, format)
-                    g.FillPath(New SolidBrush(Line.Color), path)
-            End Select
+            Using pen As New Pen(Line.Color, CSng(Line.Width)), fill As New SolidBrush(FillColor)
+                Select Case Kind
+                    Case "Line"
+                        g.DrawLine(pen, Points(0), Points(1))
+                    Case "Rectangle"
+                        g.FillRectangle(fill, Bounds)
+                        g.DrawRectangle(pen, Bounds.X, Bounds.Y, Bounds.Width, Bounds.Height)
+                    Case "Ellipse"
+                        g.FillEllipse(fill, Bounds)
+                        g.DrawEllipse(pen, Bounds)
+                    Case "Polygon"
+                        g.FillPolygon(fill, Points)
+                        g.DrawPolygon(pen, Points)
+                    Case "Text"
+                        Dim format As New StringFormat
+                        If Align = AlignHorzEnum.Center Then format.Alignment = StringAlignment.Center
+                        If Bounds.Height > 0 Then
+                            ' A table cell: one line, cut off at its width.
+                            format.FormatFlags = StringFormatFlags.NoWrap
+                            format.Trimming = StringTrimming.EllipsisCharacter
+                        End If
+                        ' Mono puts DrawString's text at the wrong place on a printer page, while
+                        ' paths land right. The font size goes from points to hundredths of an inch.
+                        Using path As New GraphicsPath, brush As New SolidBrush(Line.Color)
+                            path.AddString(Text, Font.FontFamily, CInt(Font.Style), Font.SizeInPoints * 100 / 72, Bounds, format)
+                            g.FillPath(brush, path)
+                        End Using
+                End Select
+            End Using
         End Sub
     End Class
 
