@@ -118,4 +118,32 @@ Public Class MainFormTests
                            End Using
                        End Sub)
     End Sub
+
+    <Fact>
+    Public Sub TheNetChosenInFensterOrLeftAfterClosingGetsItsMenusAndCommands()
+        InNewDirectory(Sub(dir)
+                           Using form As New mainForm()
+                               form.Show()
+                               Dim first As PEDForm = SaveNet(form, Path.Combine(dir, "a.pep"))
+                               Dim second As PEDForm = SaveNet(form, Path.Combine(dir, "b.pep"))
+                               first.setDirty()
+                               Dim fenster As ToolStripMenuItem = form.C1MainMenu1.Items.OfType(Of ToolStripMenuItem)().First(Function(i) i.Text.Contains("Fenster"))
+                               fenster.ShowDropDown()
+                               fenster.DropDownItems.Cast(Of ToolStripItem)().First(Function(i) i.Tag Is first).PerformClick()
+                               Assert.Same(first, form.ActiveMdiChild)
+                               Assert.True(form.C1CommandMenu_PetriNetz.Visible)
+                               Assert.True(form.ToolBar_PetriNetz.Visible)
+                               Assert.True(form.C1Command_PetriNetz_Stellen.Enabled)
+                               Assert.True(form.C1Command_Datei_Speichern.Enabled)
+
+                               ' The net left after the active one closes shows its own state.
+                               second.setDirty()
+                               first.setDirty(False)
+                               first.Close()
+                               Assert.Same(second, form.ActiveMdiChild)
+                               Assert.True(form.ToolBar_PetriNetz.Visible)
+                               Assert.True(form.C1Command_Datei_Speichern.Enabled)
+                           End Using
+                       End Sub)
+    End Sub
 End Class

@@ -330,6 +330,16 @@ Partial Public Class mainForm
 		' and runs here again.
 		ProgrammBeenden()
 	End Sub
+
+	''' <summary>
+	''' Under Mono a child that Activate() brings to the front, or that is left when the active
+	''' child closes, gets no Activated event; its handler sets the menus and toolbars for it.
+	''' </summary>
+	Private Sub mainForm_MdiChildActivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.MdiChildActivate
+		If Not Me.ActiveMdiChild Is Nothing Then
+			GetType(Form).GetMethod("OnActivated", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(Me.ActiveMdiChild, New Object() {EventArgs.Empty})
+		End If
+	End Sub
 #End Region
 
 #Region " Datei-Menü "
