@@ -191,6 +191,20 @@ Public Class EditorTests
     End Sub
 
     <Fact>
+    Public Sub KeysGoToTheCanvasAgainAfterAClickButNotWhileTheFocusIsElsewhere()
+        Place(AddressOf ped.ModeStellen, 100, 100)
+        Place(AddressOf ped.ModeStellen, 300, 100)
+        ' A key aimed at the properties panel, or a dialog that took the focus, leaves the net alone.
+        Click(300, 100)
+        ped.SideBar.PropertyControl.TextBoxBezeichnung.Focus()
+        main.C1Command_Bearbeiten_Löschen.PerformClick()
+        Assert.Equal(2, ed.GraphicComponentList.Count)
+        Click(300, 100)
+        main.C1Command_Bearbeiten_Löschen.PerformClick()
+        Assert.Single(ed.GraphicComponentList.ToArray())
+    End Sub
+
+    <Fact>
     Public Sub ContextMenuAndPropertiesPanel()
         Dim s As PEDStellenComponent = CType(Place(AddressOf ped.ModeStellen, 100, 100), PEDStellenComponent)
         Dim r As PEDSpracherkennerComponent = CType(Place(AddressOf ped.ModeSpracherkenner, 400, 100), PEDSpracherkennerComponent)

@@ -116,6 +116,15 @@ Partial Public Class PEDGraphicEditorControl
             End If
         End Set
     End Property
+
+    ''' <summary>
+    ''' A press on the canvas gives the puk the keyboard before the press is handled. Under Mono
+    ''' the focus does not come back to it after a modal dialog.
+    ''' </summary>
+    Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
+        _mousePuk.Focus()
+        MyBase.OnMouseDown(e)
+    End Sub
 #End Region
 
 #Region " fortlaufende ID's "
