@@ -51,6 +51,29 @@ Public Class EditorFilesTests
     End Sub
 
     <Fact>
+    Public Sub GrafikSpeichernWritesTheWholeCanvasInTheChosenFormat()
+        Dim f As PEDForm = OpenNet()
+        f.Properties.setPropertyString("APP_WORKING_PREFERENCES_PATH", Path.Combine(Dir, "bild.pep"))
+        f.Properties.setPropertyInteger("PREF_PETRINETZ_GRAPHICFORMAT", 1)   ' Windows Bitmap
+        File.Delete(Path.Combine(Dir, "bild.bmp"))
+        ' The save dialog proposes bild.png; its Save button is pressed as soon as it shows.
+        Dim accept As New Timer With {.Interval = 200}
+        AddHandler accept.Tick, Sub()
+                                    Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Text = "Grafik speichern")
+                                    If d IsNot Nothing Then accept.Stop() : d.AcceptButton.PerformClick()
+                                End Sub
+        accept.Start()
+        CType(f.MdiParent, mainForm).C1Command_PetriNetz_SaveGraphic.PerformClick()
+        accept.Dispose()
+        Using img As Image = Image.FromFile(Path.Combine(Dir, "bild.bmp"))
+            Assert.Equal(Imaging.ImageFormat.Bmp.Guid, img.RawFormat.Guid)
+            Assert.Equal(f.Editor.Size, img.Size)
+        End Using
+        File.Delete(Path.Combine(Dir, "bild.bmp"))
+        f.MdiParent.Dispose()
+    End Sub
+
+    <Fact>
     Public Sub OverviewClickCentresTheCanvasThere()
         Dim f As PEDForm = OpenNet()
         f.SideBar.OverViewControl.centerOnPoint(New Point(1400, 1600))

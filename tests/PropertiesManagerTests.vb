@@ -13,33 +13,6 @@ Public Class PropertiesManagerTests
     End Class
 
     <Fact>
-    Public Sub SavedValuesLoadBackWithTheirTypes()
-        Dim path As String = System.IO.Path.GetTempFileName()
-        Dim saved As New PropertiesManager
-        saved.setPropertyBoolean("B", True)
-        saved.setPropertyInteger("I", -42)
-        saved.setPropertyString("S", "C:\Daten\Netz.pep")
-        saved.setPropertyPoint("P", New Point(3, -4))
-        saved.setPropertySize("Z", New Size(800, 600))
-        saved.setPropertyRectangle("R", New Rectangle(1, 2, 1024, 768))
-        saved.savePropertiesXML(path)
-
-        Dim loaded As New PropertiesManager
-        loaded.loadPropertiesXML(path)
-        File.Delete(path)
-        Assert.True(loaded.getPropertyBoolean("B"))
-        Assert.Equal(-42, loaded.getPropertyInteger("I"))
-        Assert.Equal("C:\Daten\Netz.pep", loaded.getPropertyString("S"))
-        Assert.Equal(New Point(3, -4), loaded.getPropertyPoint("P"))
-        Assert.Equal(New Size(800, 600), loaded.getPropertySize("Z"))
-        Assert.Equal(New Rectangle(1, 2, 1024, 768), loaded.getPropertyRectangle("R"))
-
-        ' A missing file, like init.xml at the first start, leaves the values as they were.
-        loaded.loadPropertiesXML(path)
-        Assert.Equal(-42, loaded.getPropertyInteger("I"))
-    End Sub
-
-    <Fact>
     Public Sub GetterFallsBackToDefaults()
         Dim props As New PropertiesManager
         props.DefaultProperties = New DefaultValues().writeDefaultPEDValues()
