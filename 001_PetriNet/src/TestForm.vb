@@ -57,13 +57,15 @@ Public Class TestForm
 
         If dlgRet = DialogResult.OK Then
             Try
-                ' The old net is cleared before loading, so if loading fails the exception only
-                ' goes to the console and LabelFileName keeps the previous name.
+                ' The old net is cleared before loading, so if loading fails the error is shown
+                ' and LabelFileName is emptied.
                 engine.clear()              ' Bisheriges Netz löschen.
                 engine.loadFromFile(OpenFileDialog_PetriNetz.FileName)      ' Netz neu laden.
                 LabelFileName.Text = OpenFileDialog_PetriNetz.FileName      ' Dateinamen ausgeben.
             Catch exc As System.Exception
                 Console.Out.WriteLine(exc.ToString)
+                LabelFileName.Text = ""
+                MessageBox.Show(Me, exc.Message, "Petri-Netz öffnen", MessageBoxButtons.OK, MessageBoxIcon.Error)
             End Try
         End If
     End Sub
