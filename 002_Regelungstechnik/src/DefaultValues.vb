@@ -30,9 +30,9 @@ Public Class DefaultValues
 
         ' "/" yields a Double, which is rounded to Integer with halves going to even: (1280 -
         ' 1024) / 2 = 128, but a gap of 1 gives 0. Offsets are never negative because the size was
-        ' clamped first. They are measured from 0,0, not from the working area's own origin.
-        Dim x As Integer = (windowSize.Width - desiredWindowSizeX) / 2
-        Dim y As Integer = (windowSize.Height - desiredWindowSizeY) / 2
+        ' clamped first. They are added to the working area's own origin.
+        Dim x As Integer = screen.X + CInt((windowSize.Width - desiredWindowSizeX) / 2)
+        Dim y As Integer = screen.Y + CInt((windowSize.Height - desiredWindowSizeY) / 2)
         ' Size, location and bounds describe the same rectangle, so change them together.
         manager.setPropertySize(DefaultConstants.APP_WINDOW_SIZE, New Size(desiredWindowSizeX, desiredWindowSizeY))
         manager.setPropertyPoint(DefaultConstants.APP_WINDOW_LOCATION, New Point(x, y))
