@@ -428,6 +428,7 @@ Public Class GraphicComponent
             _foregroundColor = Value
             ' A new pen of width 2 replaces the old one, so the outline follows the new colour on
             ' the next paint.
+            If Not drawingPen Is Nothing Then drawingPen.Dispose()
             drawingPen = New Pen(_foregroundColor, 2)
         End Set
     End Property
@@ -466,7 +467,7 @@ Public Class GraphicComponent
         End Get
         Set(ByVal Value As Color)
             _selectionBackgroundColor = Value
-            selectionDrawingBrush = New SolidBrush(_selectionBackgroundColor)
+            selectionBackgroundDrawingBrush = New SolidBrush(_selectionBackgroundColor)
         End Set
     End Property
 
@@ -666,6 +667,7 @@ Public Class GraphicComponent
         If Not Lockable Then
             Exit Sub
         End If
+        Locked = True
         For i As Integer = 0 To groupMembers.Count - 1
             CType(groupMembers.Item(i), GraphicComponent).lock()
         Next
@@ -987,6 +989,7 @@ Public Class GraphicComponent
                 End If
             End If
         End If
+        _brush.Dispose()
     End Sub
 
     Public Overridable Sub PrintArrow(ByVal doc As C1.C1PrintDocument.C1PrintDocument, ByVal p1 As Point, ByVal p2 As Point, ByVal _pen As System.Drawing.Pen, ByVal scale As Double, Optional ByVal offsetX As Integer = 0, Optional ByVal offsetY As Integer = 0)
