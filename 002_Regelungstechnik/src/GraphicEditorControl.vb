@@ -164,6 +164,7 @@ Partial Public Class GraphicEditorControl
         End Get
         Set(ByVal Value As Color)
             _gridColor = Value
+            _gridDrawingPen = New Pen(_gridColor, 1)
             If GridVisible Then
                 Refresh()
             End If
@@ -218,6 +219,7 @@ Partial Public Class GraphicEditorControl
         End Get
         Set(ByVal Value As Color)
             _mouseSelectionRectangleColor = Value
+            _mouseSelectionRectangleDrawingPen = New Pen(_mouseSelectionRectangleColor, 1)
             If SelectionRectangleVisible Then
                 Refresh()
             End If
@@ -355,6 +357,7 @@ Partial Public Class GraphicEditorControl
         Dim solidBrush As Brush
         solidBrush = New System.Drawing.SolidBrush(Color.White)
         e.Graphics.FillRectangle(solidBrush, 0, 0, Me.Width, Me.Height)
+        solidBrush.Dispose()
 
         If GridVisible Then
             Dim grid_width As Integer = _gridSize.Width
@@ -574,7 +577,9 @@ Partial Public Class GraphicEditorControl
                     ' too. A selected path point brings in its first parent path under the same
                     ' rule, and that path is added once.
                     If path.StartGraphicComponent.Selected AndAlso path.EndGraphicComponent.Selected Then
-                        selected_pathComponentList.Add(path)
+                        If Not selected_pathComponentList.Contains(path) Then
+                            selected_pathComponentList.Add(path)
+                        End If
                     End If
                 ElseIf (TypeOf Me.SelectedGraphicComponentList.Item(counter_i) Is GraphicPathPointComponent) Then
                     pointComponent = CType(Me.SelectedGraphicComponentList.Item(counter_i), GraphicPathPointComponent)
