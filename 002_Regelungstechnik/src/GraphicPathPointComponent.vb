@@ -85,6 +85,8 @@ Public Class GraphicPathPointComponent
 
     Public Sub New(ByVal ed As GraphicEditorControl, Optional ByVal startPt As Boolean = False, Optional ByVal endPt As Boolean = False)
         MyBase.New(ed)
+        isStartPoint = startPt
+        isEndPoint = endPt
         isGroup = False
         Connectable = False
         Hoverable = False
@@ -386,7 +388,14 @@ Public Class GraphicPathPointComponent
         RemoveAllParents()
     End Sub
     Public Overrides Function Clone(ByVal newID As Boolean) As GraphicComponent
-        Dim result As New GraphicComponent(Me.Editor)
+        Dim result As New GraphicPathPointComponent(Me.Editor, StartPoint, EndPoint)
+        result.PointSize = PointSize
+        result.Bounds = Bounds
+        result.StartPointGraphicComponent = StartPointGraphicComponent
+        result.StartPointSelectionPointIndex = StartPointSelectionPointIndex
+        result.EndPointGraphicComponent = EndPointGraphicComponent
+        result.EndPointSelectionPointIndex = EndPointSelectionPointIndex
+        result.geometryChange()
         Dim i As Integer
 
         For i = 0 To groupMembers.Count - 1
@@ -412,7 +421,7 @@ Public Class GraphicPathPointComponent
         For i = 0 To ParentList.Count - 1
             CType(ParentList(i), GraphicComponent).Selected = False
         Next
-        Dim gpc As GraphicPathComponent = CType(ParentList(0), GraphicPathComponent)
+        Dim gpc As GraphicPathComponent = CType(getParentAtIndex(0), GraphicPathComponent)
         If gpc Is Nothing Then
             Return
         End If
@@ -428,7 +437,7 @@ Public Class GraphicPathPointComponent
         Dim i As Integer
 
         ' Only the first parent path is considered for automatic selection.
-        Dim gpc As GraphicPathComponent = CType(ParentList(0), GraphicPathComponent)
+        Dim gpc As GraphicPathComponent = CType(getParentAtIndex(0), GraphicPathComponent)
         If gpc Is Nothing Then
             Return
         End If
