@@ -245,7 +245,7 @@ Partial Public Class mainForm
 			End Try
 		End If
 
-		If (startupProps.getPropertyBoolean("APP_TTSENABLED")) Then
+		If (startupProps.getPropertyBoolean("APP_SRENABLED")) Then
 			Try
 				theEar = New Listener(Me)
 			Catch ex As Exception
@@ -383,7 +383,7 @@ Partial Public Class mainForm
 			' Only the base name is kept, e.g. "C:\Daten\Kreis.rtp" becomes "C:\Daten\Kreis". The
 			' check below always tests the ".rtp" file, whatever extension was picked.
 			slashPos = fileName.LastIndexOf(".")
-			fileName = fileName.Substring(0, slashPos)
+			If slashPos >= 0 Then fileName = fileName.Substring(0, slashPos)
 
 
 			isValid = startupProps.testPropertiesXML(fileName & ".rtp")
