@@ -387,6 +387,7 @@ Public Class PEDBeschriftungsComponent
         ' Needed because the TextEditor setter sends Nothing only to the plain editor field.
         ' Without it, TextChanged would stay hooked to the removed box.
         Me._rtfTextEditor = Nothing
+        tb.Dispose()
         Me.Editing = False
 
         Editor.Refresh()
@@ -409,6 +410,7 @@ Public Class PEDBeschriftungsComponent
 
         Me.TextEditor = Nothing
         Me._rtfTextEditor = Nothing
+        TextBox.Dispose()
         Me.Editing = False
         ' Marks the document modified. The editor must be a PEDGraphicEditorControl, otherwise the
         ' cast throws.
