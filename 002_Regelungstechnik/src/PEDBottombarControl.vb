@@ -161,6 +161,7 @@ Public Class PEDBottombarControl
         ppf.Properties = Me.PEDClient.Properties
         ppf.Client = Me
         ppf.ShowDialog(Me)
+        ppf.Dispose()
     End Sub
 
     Private Sub MenuItem_Log_Drucken_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles MenuItem_Log_Drucken.Click
@@ -171,6 +172,7 @@ Public Class PEDBottombarControl
         ppf.Properties = Me.PEDClient.Properties
         ppf.Client = Me
         ppf.C1PrintPreview1.Print()
+        ppf.Dispose()
     End Sub
     Public Function documentRenderer(ByVal querformat As Boolean, ByVal oben As Integer, ByVal unten As Integer, ByVal links As Integer, ByVal rechts As Integer) As C1.C1PrintDocument.C1PrintDocument Implements PrintPreviewFormInterface.documentRenderer
         Dim document As New C1.C1PrintDocument.C1PrintDocument()
