@@ -718,7 +718,7 @@ Public Class PEDEigenschaftenControl
             pfad = pfad.Substring(0, pfad.LastIndexOfAny("\/".ToCharArray()))
             ' StartsWith here compares with the current culture and is case-sensitive, so a chosen
             ' path that differs only in letter case is rejected.
-            If filename.StartsWith(pfad) Then
+            If filename.StartsWith(pfad) AndAlso filename.IndexOfAny("\/".ToCharArray(), pfad.Length) = pfad.Length Then
                 ' The path is stored relative to the working directory, skipping the separator:
                 ' "C:\w\g\a.xml" becomes "g\a.xml".
                 filename = filename.Substring(pfad.Length + 1)
@@ -758,6 +758,7 @@ Public Class PEDEigenschaftenControl
         Else
             CType(_graphicComponent, PEDSpracherkennerComponent).GrammerFile = TextBoxGrammatik.Text
         End If
+        PEDClient.setDirty(True)
     End Sub
 
     Private Sub TextBoxGrammatik_LostFocus(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles TextBoxGrammatik.LostFocus
