@@ -364,14 +364,18 @@ Public Class PEDEinstellungenForm
         Dim val As DialogResult
         Dim doc As PrintDocument
         Dim settings As PageSettings
+        Dim paper As System.Drawing.Printing.PaperSize
         With pageSetup
             doc = New PrintDocument
             settings = New PageSettings
-            settings.PaperSize = getPaperSize(Me.PaperSize, doc)
+            paper = getPaperSize(Me.PaperSize, doc)
+            If Not paper Is Nothing Then
+                settings.PaperSize = paper
+            End If
             ' Width and Height are only pushed into the paper size when the printer's size is
             ' named "custom" (compared case-insensitively). Named sizes keep the printer's own
             ' dimensions.
-            If settings.PaperSize.PaperName.ToLower.Equals("custom") Then
+            If Not paper Is Nothing AndAlso paper.PaperName.ToLower.Equals("custom") Then
                 settings.PaperSize.Width = Me.PaperWidth
                 settings.PaperSize.Height = Me.PaperHeight
             End If
