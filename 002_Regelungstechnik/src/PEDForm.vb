@@ -375,6 +375,8 @@ Partial Public Class PEDForm
     '
     '===========================================================================
     Private Function saveImplementation() As Boolean
+        Dim wasNewFile As Boolean = isNewFile
+        Dim wasClean As Boolean = isClean
         Try
             ' Copies the current window layout and settings into both managers first, so the
             ' files written below match the window as it is now.
@@ -382,7 +384,7 @@ Partial Public Class PEDForm
 
             ' SYSTEM_ keys are runtime state and are kept out of the file. Until setDirty and
             ' setNewFile below add them again, isNewFile reads True and isClean reads False.
-            ' After an exception they stay absent.
+            ' After an exception they are set back to their earlier values.
             props.removeAllStartingWith("SYSTEM_")
             props.savePropertiesXML(props.getPropertyString("APP_WORKING_PREFERENCES_PATH"))
             Dim propDocumentPath As String = props.getPropertyString("APP_WORKING_PREFERENCES_PATH")
@@ -403,6 +405,10 @@ Partial Public Class PEDForm
             If _debug Then
                 Console.Out.WriteLine(ex.ToString)
             End If
+            setNewFile(wasNewFile)
+            setDirty(Not wasClean)
+            MessageBox.Show(Me, "Das Petri-Netz konnte nicht gespeichert werden." + Environment.NewLine + ex.Message, _
+                "Petri-Netz speichern", MessageBoxButtons.OK, MessageBoxIcon.Error)
             Return False
         End Try
     End Function
@@ -699,7 +705,9 @@ Partial Public Class PEDForm
                             Return False
                         End If
                     Else
-                        savePetriNetz()
+                        If Not savePetriNetz() Then
+                            Return False
+                        End If
                     End If
                 ' No closes without writing the drawing.
                 Case DialogResult.No
@@ -1696,15 +1704,16 @@ Partial Public Class PEDForm
     Public Sub saveGraphicImplementation(ByVal fname As String, ByVal iformat As System.Drawing.Imaging.ImageFormat)
         ' The bitmap has the editor's full size, not only the part visible in the scrolling
         ' panel.
-        Dim img As Image = New Bitmap(Editor.Width, Editor.Height, Imaging.PixelFormat.Format32bppArgb)
-        Dim dc As Graphics = Graphics.FromImage(img)
-        Dim pRect As New Rectangle(0, 0, Editor.Width, Editor.Height)
-        Dim pe As New PaintEventArgs(dc, pRect)
+        Using img As Image = New Bitmap(Editor.Width, Editor.Height, Imaging.PixelFormat.Format32bppArgb), _
+              dc As Graphics = Graphics.FromImage(img)
+            Dim pRect As New Rectangle(0, 0, Editor.Width, Editor.Height)
+            Dim pe As New PaintEventArgs(dc, pRect)
 
-        ' SnapShot paints the net into the bitmap through the given PaintEventArgs.
-        Editor.SnapShot(pe)
+            ' SnapShot paints the net into the bitmap through the given PaintEventArgs.
+            Editor.SnapShot(pe)
 
-        img.Save(fname, iformat)
+            img.Save(fname, iformat)
+        End Using
     End Sub
 
     Public Sub GrafikSpeichern(Optional ByVal dirPath As String = Nothing)
