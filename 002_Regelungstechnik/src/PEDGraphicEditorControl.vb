@@ -953,13 +953,17 @@ Partial Public Class PEDGraphicEditorControl
             ActualPath.AddStartPoint(gc, selectionIndex, CType(gc, GraphicPathPointComponent))
             gc.addConnection(ActualPath)
         End If
-        ' The path is finished (and may be merged away) before the tree is told about its
-        ' first part.
+        ' The path is finished (and may be merged away) before the tree is updated.
         doPathFinishing(ActualPath)
 
         ' meldung an den baum
         With pedClient.SideBar.StructureControl
-            .addPathPointComponent(ActualPath, CType(ActualPath.Parts.Item(0), GraphicPathPointComponent), True, True)
+            If GraphicComponentList.Contains(ActualPath) Then
+                .addPathPointComponent(ActualPath, CType(ActualPath.Parts.Item(0), GraphicPathPointComponent), True, True)
+            Else
+                .removeGraphicComponent(ActualPath, True)
+                .cleanFlexGrid()
+            End If
             If pedClient.Properties.getPropertyBoolean("PREF_PETRINETZ_VISITEDITMODES") Then
                 pedClient.ModeAuswahl()
             End If
@@ -1045,7 +1049,7 @@ Partial Public Class PEDGraphicEditorControl
             For i = 0 To tmpGC.Connections.Count - 1
                 matchingPath = CType(tmpGC.Connections.Item(i), PEDPathComponent)
                 If path.EndGraphicComponent Is matchingPath.EndGraphicComponent _
-                        AndAlso path.StartSelectionPointIndex < 6 _
+                        AndAlso matchingPath.StartSelectionPointIndex < 6 _
                         AndAlso path.Type = matchingPath.Type _
                         AndAlso Not path Is matchingPath Then
                     pathExists = True
@@ -1493,10 +1497,11 @@ Partial Public Class PEDGraphicEditorControl
 
 
             reader.Read()
-            reader.Close()
         Catch ex As Exception
             If _debug Then Console.Out.WriteLine(ex.ToString)
             Return False
+        Finally
+            If Not reader Is Nothing Then reader.Close()
         End Try
         Return True
     End Function
@@ -1629,10 +1634,10 @@ Partial Public Class PEDGraphicEditorControl
 
                 reader.Read()
             End While
-
-            reader.Close()
         Catch ex As Exception
             If _debug Then Console.Out.WriteLine(ex.ToString)
+        Finally
+            If Not reader Is Nothing Then reader.Close()
         End Try
         ' Always deselect everything
         While SelectedGraphicComponentList.Count > 0
@@ -1710,9 +1715,11 @@ Partial Public Class PEDGraphicEditorControl
 
             writer.WriteEndDocument()
             writer.Flush()
-            writer.Close()
         Catch ex As Exception
             If _debug Then Console.Out.WriteLine(ex.ToString)
+            Throw
+        Finally
+            If Not writer Is Nothing Then writer.Close()
         End Try
     End Sub
 #End Region
