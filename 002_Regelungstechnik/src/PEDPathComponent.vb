@@ -822,6 +822,7 @@ Public Class PEDPathComponent
     Public Overrides Sub EditorCancel()
         Dim txtBox As RichTextBox = CType(Me.TextEditor, RichTextBox)
         Me.Editor.Controls.Remove(txtBox)
+        txtBox.Dispose()
         Me.Editing = False
         Me.Editor.Refresh()
     End Sub
@@ -847,6 +848,7 @@ Public Class PEDPathComponent
             Me.Value = Int32.Parse(txt)
         Catch ex As Exception
         End Try
+        txtBox.Dispose()
         Me.TextEditor = Nothing
         Me.Editing = False
 
