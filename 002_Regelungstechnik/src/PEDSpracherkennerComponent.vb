@@ -431,7 +431,7 @@ Public Class PEDSpracherkennerComponent
 
 		doc.RenderDirectRectangle(X * scale + 5 - offsetX, Y * scale + 5 - offsetY, (X + Width) * scale - 5 - offsetX, (Y + Height) * scale - 5 - offsetY, New C1.C1PrintDocument.LineDef(Color.Black, 2), Color.White)
 		doc.RenderDirectRectangle(X * scale + 5 - offsetX, Y * scale + 5 - offsetY, (X + Width) * scale - 5 - offsetX, Y * scale + 15 - offsetY, Color.Black, 1, Color.Black)
-		doc.RenderDirectRectangle(X * scale + 5 - offsetX, Y * scale + Height - 10 - offsetY, (X + Width) * scale - 5 - offsetX, (Y + Height) * scale - 5 - offsetY, Color.Black, 1, Color.Black)
+		doc.RenderDirectRectangle(X * scale + 5 - offsetX, (Y + Height) * scale - 10 - offsetY, (X + Width) * scale - 5 - offsetX, (Y + Height) * scale - 5 - offsetY, Color.Black, 1, Color.Black)
 
 		' Same row layout as Paint: the slots, then "Leer", then "Nicht erkannt".
 		Dim pCount As Integer = SlotList.Count + 1
@@ -460,8 +460,8 @@ Public Class PEDSpracherkennerComponent
 		'text zeichnen
 		If CType(Editor, PEDGraphicEditorControl).showText Then
 
-			Dim textPoint As Point = New Point(X + CType(Width / 2 - offsetX, Integer), Y + CType(Height / 2, Integer) - offsetY)
-			doc.RenderDirectText(textPoint.X + _textPositionDelta.Width, textPoint.Y + _textPositionDelta.Height, "" & Text, 500, _textFont, _textColor)
+			Dim textPoint As Point = New Point(CType(X * scale + Width * scale / 2 - offsetX, Integer), CType(Y * scale + Height * scale / 2, Integer) - offsetY)
+			doc.RenderDirectText(textPoint.X + CInt(_textPositionDelta.Width * scale), textPoint.Y + CInt(_textPositionDelta.Height * scale), "" & Text, 500, _textFont, _textColor)
 		End If
 
 	End Sub ' Print
@@ -626,11 +626,14 @@ Public Class PEDSpracherkennerComponent
 
 		If manager.PEDClient.Properties.getPropertyBoolean("PREF_PETRINETZ_SREMULATE") Then Exit Sub
 
+		Dim theRecoContext As SpeechLib.SpSharedRecoContext = Nothing
+		Dim paused As Boolean = False
+
 		Try
 
 			'hier schaltest du erst mal die Erkennung komplett ab, bis alles
 			'konfiguriert ist
-			Dim theRecoContext As SpeechLib.SpSharedRecoContext = manager.PEDClient.mainApp.theEar.RecoContext
+			theRecoContext = manager.PEDClient.mainApp.theEar.RecoContext
 			Dim theGrammar As SpeechLib.ISpeechRecoGrammar = manager.PEDClient.mainApp.theEar.Grammar
 
 
@@ -639,6 +642,7 @@ Public Class PEDSpracherkennerComponent
 				theGrammar.DictationUnload()
 			End If
 			theRecoContext.Pause()
+			paused = True
 
 			'check ob es eine gammerFile gibt
 			If useGrammerFile Then
@@ -707,8 +711,17 @@ Public Class PEDSpracherkennerComponent
 
 			'reactivate recognizer
 			theRecoContext.Resume()
+			paused = False
 		Catch ex As Exception
 			If _debug Then Console.Out.WriteLine(ex.ToString())
+		Finally
+			If paused Then
+				Try
+					theRecoContext.Resume()
+				Catch resumeEx As Exception
+					If _debug Then Console.Out.WriteLine(resumeEx.ToString())
+				End Try
+			End If
 		End Try
 	End Sub ' initSpracherkennung
 
@@ -945,6 +958,7 @@ Public Class PEDSpracherkennerComponent
 			.OnNotRecognizedClearRecognitionBuffer = OnNotRecognizedClearRecognitionBuffer
 			.Echo = Echo
 			.GrammerFile = GrammerFile
+			.AlwaysSpeakPrompt = AlwaysSpeakPrompt
 
 		Dim ii As Integer
 		Dim theSpeechSlot As PEDSpracherkennerSlot
