@@ -39,6 +39,7 @@ Public Class PEDSpracherkennerSlot
 			._consume = _consume
 			._clearBuffer = _clearBuffer
 			._weight = _weight
+			._type = _type
 		End With
 
 	End Function
