@@ -196,9 +196,9 @@ Public Class PEDStellenComponent
         doc.RenderDirectEllipse((X * scale) + 5 - offsetX, (Y * scale) + 5 - offsetY, (Width * scale) - 10, (Height * scale) - 10, d, Color.White)
 
         'Markenpunkte einzeichnen
-        Dim center As Point = New Point(x + CInt(Width / 2 - offsetX), y + CInt(Height / 2) - offsetY)
-        Dim xp As Integer = Width / 8
-        Dim yp As Integer = Height / 8
+        Dim center As Point = New Point(CInt((x + Width / 2) * scale) - offsetX, CInt((y + Height / 2) * scale) - offsetY)
+        Dim xp As Integer = CInt(Width * scale / 8)
+        Dim yp As Integer = CInt(Height * scale / 8)
         Dim ps As Integer = Me._markenPointSize / 2
         If marken > 0 Then
             If marken = 1 Then
@@ -218,20 +218,20 @@ Public Class PEDStellenComponent
             Else
                 ' For print the number is centered over the full width of the place, not shifted
                 ' by its digit count.
-                doc.RenderDirectText(X - offsetX, center.Y - CInt(_markenFont.Height / 2), "" & marken, Width, _markenFont, _markenColor, C1.C1PrintDocument.AlignHorzEnum.Center)
+                doc.RenderDirectText(CInt(X * scale) - offsetX, center.Y - CInt(_markenFont.Height / 2), "" & marken, CInt(Width * scale), _markenFont, _markenColor, C1.C1PrintDocument.AlignHorzEnum.Center)
             End If
         End If
 
         'Stellenbeschraenkung einzeichnen
         If _limit > 0 AndAlso CType(editor, PEDGraphicEditorControl).showStellenLimit Then
-            Dim lp1 As Point = New Point((Bounds.X + Bounds.Width) - xp - _limitStrokeSize - offsetX, (Bounds.Y + Bounds.Height) - yp - _limitStrokeSize - offsetY)
-            Dim lp2 As Point = New Point((Bounds.X + Bounds.Width) - xp - offsetX, (Bounds.Y + Bounds.Height) - yp - offsetY)
+            Dim lp1 As Point = New Point(CInt((Bounds.X + Bounds.Width) * scale) - xp - _limitStrokeSize - offsetX, CInt((Bounds.Y + Bounds.Height) * scale) - yp - _limitStrokeSize - offsetY)
+            Dim lp2 As Point = New Point(CInt((Bounds.X + Bounds.Width) * scale) - xp - offsetX, CInt((Bounds.Y + Bounds.Height) * scale) - yp - offsetY)
             doc.RenderDirectLine(lp1.X, lp1.Y, lp2.X, lp2.Y, Color.Black, 2)
             doc.RenderDirectText(lp2.X + 2, CInt(lp2.Y - _limitFont.Height / 2), "" & _limit, 50, _limitFont, _limitColor, C1.C1PrintDocument.AlignHorzEnum.Left)
         End If
 
         If CType(editor, PEDGraphicEditorControl).showText Then
-            doc.RenderDirectText(center.X + _textPositionDelta.Width, center.Y + _textPositionDelta.Height, "" & Text, 500, _textFont, _textColor, C1.C1PrintDocument.AlignHorzEnum.Left)
+            doc.RenderDirectText(center.X + CInt(_textPositionDelta.Width * scale), center.Y + CInt(_textPositionDelta.Height * scale), "" & Text, 500, _textFont, _textColor, C1.C1PrintDocument.AlignHorzEnum.Left)
         End If
     End Sub
     Public Overrides Sub PaintShadow(ByVal e As PaintEventArgs, ByVal delta As Size)
@@ -272,6 +272,7 @@ Public Class PEDStellenComponent
     Public Overridable Sub MarkenEditorCancel()
         Dim tb As RichTextBox = CType(textEditor, RichTextBox)
         editor.Controls.Remove(tb)
+        tb.Dispose()
     End Sub
 
     Public Overridable Sub MarkenEditorEnd()
@@ -282,6 +283,7 @@ Public Class PEDStellenComponent
             Marken = Integer.Parse(tb.Text)
         Catch ex As Exception
         End Try
+        tb.Dispose()
         ' Tokens are clamped in this order: sign removed, then the manager's maximum per place,
         ' then the limit when one is set. If the text cannot be parsed, the previous value is
         ' kept.
@@ -318,6 +320,7 @@ Public Class PEDStellenComponent
     Public Overridable Sub LimitEditorCancel()
         Dim tb As RichTextBox = CType(textEditor, RichTextBox)
         editor.Controls.Remove(tb)
+        tb.Dispose()
     End Sub
 
     Public Overridable Sub LimitEditorEnd()
@@ -328,6 +331,7 @@ Public Class PEDStellenComponent
             _limit = Integer.Parse(tb.Text)
         Catch ex As Exception
         End Try
+        tb.Dispose()
         If _limit < 0 Then _limit = -_limit
         ' The capacity uses the same upper bound as the token count, MaxMarkenProStelle.
         If _limit > CType(Editor, PEDGraphicEditorControl).pedClient.Manager.MaxMarkenProStelle Then _limit = CType(Editor, PEDGraphicEditorControl).pedClient.Manager.MaxMarkenProStelle
