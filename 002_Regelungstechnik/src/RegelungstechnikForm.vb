@@ -168,7 +168,7 @@ Public Class RegelungstechnikForm
         Dim result As DialogResult = SaveFileDialog_Regelkreis.ShowDialog(main)
         If result = Windows.Forms.DialogResult.OK Then
             Dim filePath As String = SaveFileDialog_Regelkreis.FileName
-            Dim geomPrefFilePath As String = filePath.Substring(0, filePath.LastIndexOf("."))
+            Dim geomPrefFilePath As String = System.IO.Path.ChangeExtension(filePath, Nothing)
             Dim wPath As String = SaveFileDialog_Regelkreis.FileName
             wPath = wPath.Substring(0, wPath.LastIndexOfAny("\/".ToCharArray()))
             props.setPropertyString("APP_WORKING_PREFERENCES_PATH", geomPrefFilePath + ".rtp")
@@ -290,7 +290,9 @@ Public Class RegelungstechnikForm
                         Return False
                     End If
                 Else
-                    saveRegelkreis()
+                    If Not saveRegelkreis() Then
+                        Return False
+                    End If
                 End If
             ElseIf (result = Windows.Forms.DialogResult.No) Then
             Else
