@@ -27,9 +27,9 @@ Public Class Speaker
         ' Flag 1 makes Speak asynchronous. Any failure, including a missing voice, is swallowed so
         ' callers are never interrupted.
         Try
-            theVoice.Speak(text, UInteger.Parse("0"), UInteger.Parse("1"))
+            theVoice.Speak(text, UInteger.Parse("1"), UInteger.Parse("0"))
             If waitFor Then
-                theVoice.WaitUntilDone(UInteger.Parse("0"))
+                theVoice.WaitUntilDone(UInteger.MaxValue)
             End If
         Catch ex As Exception
         End Try
