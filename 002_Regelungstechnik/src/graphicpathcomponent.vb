@@ -581,6 +581,8 @@ Public Class GraphicPathComponent
                 Me.EndGraphicComponent.removeConnection(Me)
             End If
             Me.Editor.Remove(Me.Connections)
+            _pathDrawingPen.Dispose()
+            _selectedPathDrawingPen.Dispose()
         End If
     End Sub
 
