@@ -407,11 +407,11 @@ Public Class PNEngine
     ''' </summary>
     Public Sub add(ByVal element As PNElement, Optional ByVal isDirty As Boolean = True)
         If TypeOf element Is PNStelle Then
-            _stellen.Add(element)
             _stellenHash.Add(element.ID, element)
+            _stellen.Add(element)
         ElseIf TypeOf element Is PNTransition Then
-            _transitionen.Add(element)
             _transitionenHash.Add(element.ID, element)
+            _transitionen.Add(element)
             Dim t As PNTransition = CType(element, PNTransition)
             t.addTransitionListenerStartAtFirstPos(Me)
             t.addTransitionListenerEnd(Me)
@@ -419,11 +419,11 @@ Public Class PNEngine
                 _dirtyTransitions.Add(element)
             End If
         ElseIf TypeOf element Is PNVerbindung Then
-            _verbindungen.Add(element)
             _verbindungenHash.Add(element.ID, element)
+            _verbindungen.Add(element)
         ElseIf TypeOf element Is PNBeschreibung Then
-            _beschriftungen.Add(element)
             _beschriftungenHash.Add(element.ID, element)
+            _beschriftungen.Add(element)
         End If
     End Sub
 
@@ -544,18 +544,23 @@ Public Class PNEngine
                 End Try
                 reader.Read()
             End While
-            reader.Close()
             ' The load-time marking that initialize restores. It is not taken when the header
             ' check returns early.
             _initialSnapShot = SnapShot
         Catch ex As Exception
             If _debug Then Console.Out.WriteLine(ex.ToString)
+        Finally
+            reader.Close()
         End Try
     End Sub
 
     Public Sub saveToFile(ByVal fileName As String)
         Dim w As New XmlTextWriter(fileName, Nothing)
-        saveToStream(w)
+        Try
+            saveToStream(w)
+        Finally
+            w.Close()
+        End Try
     End Sub
     Public Sub saveToStream(ByVal writer As System.Xml.XmlTextWriter)
         saveImplementation(writer)
@@ -573,7 +578,7 @@ Public Class PNEngine
 
     Public Sub pushProgress(Optional ByVal value As Int32 = 0, Optional ByVal total As Int32 = 100)
         If value = -1 OrElse total = -1 Then
-            fireEngineAudioLevelEvent(0)
+            fireEngineProgressBarEvent(0)
         Else
             ' Example: 3 of 12 gives 25.
             Dim v As Double = 100.0 * value / total
@@ -942,11 +947,13 @@ Public Class PNEngine
             ' likely.
             Dim idx As Int32 = _random.Next(size)
             Dim e As PNTransition = CType(FeuerbereiteTransitionen.Item(idx), PNTransition)
+            Dim stepsBefore As Long = _stepCounter
             fireTransition(e)
             ' A recognizer sets suspendExecution. The step is then neither counted nor is the
             ' engine timer re-armed, and the engine stays idle until _recognizeTimer_Tick calls
-            ' resumeExecution.
-            If suspendExecution Then Return
+            ' resumeExecution. With timeout 0 that call has already run inside fireTransition
+            ' and counted the step.
+            If suspendExecution OrElse _stepCounter <> stepsBefore Then Return
             evalFeuerbereiteTransitionen()
             _stepCounter = _stepCounter + 1
             fireEngineStepEvent()
