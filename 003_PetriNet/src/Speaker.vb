@@ -26,9 +26,10 @@ Public Class Speaker
     End Property
 
     Public Overloads Sub doSpeak(ByVal text As String, Optional ByVal waitFor As Boolean = False)
+        If Not enabled OrElse theVoice Is Nothing Then Return
         theVoice.Speak(text, CUInt("0"), CUInt("1"))
         If waitFor Then
-            theVoice.WaitUntilDone(CUInt("0"))
+            theVoice.WaitUntilDone(UInteger.MaxValue)
         End If
     End Sub
 
