@@ -282,8 +282,8 @@ Public Class PEDTransitionComponent
         ' Corner coordinates are scaled first and then inset by 5 on each side.
         doc.RenderDirectRectangle(Me.X * scale + 5 - offsetX, Me.Y * scale + 5 - offsetY, (Me.X + Me.Width) * scale - 5 - offsetX, (Me.Y + Me.Height) * scale - 5 - offsetY, ld, Color.Black)
         If (CType(Me.Editor, PEDGraphicEditorControl).showText) Then
-            Dim textPos As Point = New Point(Me.X + CInt(Me.Width / 2 - offsetX), Me.Y + CInt(Me.Height / 2) - offsetY)
-            doc.RenderDirectText(textPos.X + Me._textPositionDelta.Width, textPos.Y + Me._textPositionDelta.Height, "" & Me.Text, 500, Me._textFont, Me._textColor)
+            Dim textPos As Point = New Point(CInt((Me.X + Me.Width / 2) * scale) - offsetX, CInt((Me.Y + Me.Height / 2) * scale) - offsetY)
+            doc.RenderDirectText(textPos.X + CInt(Me._textPositionDelta.Width * scale), textPos.Y + CInt(Me._textPositionDelta.Height * scale), "" & Me.Text, 500, Me._textFont, Me._textColor)
         End If
     End Sub
 
