@@ -1278,6 +1278,7 @@ Partial Public Class PEDForm
         f.Client = Editor
 
         f.ShowDialog(Me)
+        f.Dispose()
     End Sub
 
     Public Sub EinstellungenDialog()
@@ -1314,6 +1315,7 @@ Partial Public Class PEDForm
 
         'mitdruckt
         f.C1PrintPreview1.Print()
+        f.Dispose()
     End Sub
 #End Region
 
