@@ -28,6 +28,18 @@ Public Class EditorFilesTests
         Assert.True(f.savePetriNetz())
     End Sub
 
+    ' Presses the first button, Yes or OK, of each message box that shows.
+    Private Shared Function AnswerYes() As Timer
+        Dim answer As New Timer With {.Interval = 200}
+        AddHandler answer.Tick, Sub()
+                                    For Each d As Form In Application.OpenForms.Cast(Of Form)().Where(Function(o) o.Modal AndAlso o.AcceptButton IsNot Nothing).ToArray()
+                                        d.AcceptButton.PerformClick()
+                                    Next
+                                End Sub
+        answer.Start()
+        Return answer
+    End Function
+
     <Fact>
     Public Sub SavedNetOpensTheSame()
         Dim f As PEDForm = OpenNet()
@@ -46,6 +58,16 @@ Public Class EditorFilesTests
         Dim expected As String = File.ReadAllText(PNEngineTests.DataFile("ampel.ped"))
         Assert.Equal(expected, File.ReadAllText(Path.Combine(Dir, "a.ped")))
         Assert.Equal(expected, File.ReadAllText(Path.Combine(Dir, "b.ped")))
+
+        ' A drawing that cannot be written leaves the net unsaved, and closing with Yes keeps it open.
+        Directory.CreateDirectory(Path.Combine(Dir, "d.ped"))
+        g.Properties.setPropertyString("APP_WORKING_PREFERENCES_PATH", Path.Combine(Dir, "d.pep"))
+        g.setDirty()
+        Using answer As Timer = AnswerYes()
+            Assert.False(g.PEDBeenden())
+        End Using
+        Assert.False(g.isClean)
+        Directory.Delete(Path.Combine(Dir, "d.ped"))
         f.MdiParent.Dispose()
         g.MdiParent.Dispose()
     End Sub

@@ -98,6 +98,15 @@ Public Class EditorTests
         Assert.Equal(1, Paths().Count)
         Click(100, 100) : Click(300, 100)
         Assert.Equal(PEDPathType.Negativ, CType(Paths()(1), PEDPathComponent).Type)
+        ' On a recognizer, an arc from its frame and one from a slot row stay two arcs.
+        Place(AddressOf ped.ModeSpracherkenner, 500, 300)
+        Dim r As GraphicComponent = ed.GraphicComponentList.OfType(Of PEDSpracherkennerComponent)().First()
+        For Each i As Integer In New Integer() {7, 1}
+            Dim pt As Point = r.GetSelectionPoint(i) + New Size(2, 2)
+            ped.ModeVerbindungen()
+            Click(pt.X, pt.Y) : Click(100, 100)
+        Next
+        Assert.Equal(4, Paths().Count)
     End Sub
 
     <Fact>
@@ -249,7 +258,9 @@ Public Class EditorTests
         pc.TextBoxTimeout.Text = "500"
         pc.CheckBoxErkennungsBufferEcho.Checked = Not r.Echo
         pc.CheckBoxClearSpeakBuffer.Checked = Not r.ClearSpeakBuffer
+        ped.setDirty(False)
         pc.TextBoxGrammatik.Text = ""
+        Assert.False(ped.isClean)
         Assert.Equal(0, r.Timeout)
         Assert.Equal(pc.CheckBoxErkennungsBufferEcho.Checked, r.Echo)
         Assert.Equal(pc.CheckBoxClearSpeakBuffer.Checked, r.ClearSpeakBuffer)

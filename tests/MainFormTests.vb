@@ -57,6 +57,15 @@ Public Class MainFormTests
 
                                ' Without a help viewer the command must not stop the program.
                                form.C1Command_Hilfe_Online.PerformClick()
+
+                               ' Speech input follows its own setting, also with speech output off.
+                               init.setPropertyBoolean("APP_TTSENABLED", False)
+                               init.savePropertiesXML(Path.Combine(dir, "init.xml"))
+                               Using other As New mainForm()
+                                   other.Show()
+                                   Assert.Null(other.theVoice)
+                                   Assert.NotNull(other.theEar)
+                               End Using
                            End Using
                        End Sub)
     End Sub

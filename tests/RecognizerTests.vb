@@ -3,11 +3,11 @@ Imports Xunit
 
 Public Class RecognizerTests
     ''' <summary>Fires the recognizer, lets it hear the phrase and runs the message loop until it is done.</summary>
-    Private Shared Function Outcome(ByVal heard As String) As PNEngine
+    Private Shared Function Outcome(ByVal heard As String, Optional ByVal timeout As Integer = 400) As PNEngine
         Dim engine As New PNEngine()
         engine.LogTrace = False
         engine.loadFromFile(PNEngineTests.DataFile("erkenner.ped"))
-        CType(engine.getTransition("frage"), PNSpracherkenner).Timeout = 400
+        CType(engine.getTransition("frage"), PNSpracherkenner).Timeout = timeout
         engine.evalFeuerbereiteTransitionen()
         engine.doExecute()
         If heard IsNot Nothing Then engine.TheEar.RecoContext.Hear(heard)
@@ -22,6 +22,10 @@ Public Class RecognizerTests
         Assert.Equal(1, engine.Marken("licht"))
         Assert.Equal(1, Outcome("Fenster zu").Marken("unbekannt"))
         Assert.Equal(1, Outcome(Nothing).Marken("leer"))
+        ' Without a timeout the recognizer decides at once; its firing is one step.
+        engine = Outcome(Nothing, 0)
+        Assert.Equal(1, engine.Marken("leer"))
+        Assert.Equal(1, engine.StepCounter)
     End Sub
 
     <Fact>
