@@ -26,7 +26,7 @@ Public Class Speaker
     End Property
 
     Public Overloads Sub doSpeak(ByVal text As String, Optional ByVal waitFor As Boolean = False)
-        If Not enabled OrElse theVoice Is Nothing Then Return
+        If Not enabled Then Return
         theVoice.Speak(text, CUInt("0"), CUInt("1"))
         If waitFor Then
             theVoice.WaitUntilDone(UInteger.MaxValue)

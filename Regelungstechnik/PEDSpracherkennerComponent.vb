@@ -708,13 +708,10 @@ Public Class PEDSpracherkennerComponent
 			manager.PEDClient.mainApp.theEar.Grammar = theGrammar
 
 			theGrammar.DictationSetState(SpeechLib.SpeechRuleState.SGDSActive)
-
-			'reactivate recognizer
-			theRecoContext.Resume()
-			paused = False
 		Catch ex As Exception
 			If _debug Then Console.Out.WriteLine(ex.ToString())
 		Finally
+			'reactivate recognizer
 			If paused Then
 				Try
 					theRecoContext.Resume()
