@@ -28,7 +28,7 @@ Public Class EditorFilesTests
         Assert.True(f.savePetriNetz())
     End Sub
 
-    ' Presses the first button, Yes or OK, of each message box that shows.
+    ' Presses the default button (Yes, OK, Save) of each dialog that shows.
     Private Shared Function AnswerYes() As Timer
         Dim answer As New Timer With {.Interval = 200}
         AddHandler answer.Tick, Sub()
@@ -79,14 +79,9 @@ Public Class EditorFilesTests
         f.Properties.setPropertyInteger("PREF_PETRINETZ_GRAPHICFORMAT", 1)   ' Windows Bitmap
         File.Delete(Path.Combine(Dir, "bild.bmp"))
         ' The save dialog proposes bild.png; its Save button is pressed as soon as it shows.
-        Dim accept As New Timer With {.Interval = 200}
-        AddHandler accept.Tick, Sub()
-                                    Dim d As Form = Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(o) o.Text = "Grafik speichern")
-                                    If d IsNot Nothing Then accept.Stop() : d.AcceptButton.PerformClick()
-                                End Sub
-        accept.Start()
-        CType(f.MdiParent, mainForm).C1Command_PetriNetz_SaveGraphic.PerformClick()
-        accept.Dispose()
+        Using accept As Timer = AnswerYes()
+            CType(f.MdiParent, mainForm).C1Command_PetriNetz_SaveGraphic.PerformClick()
+        End Using
         Using img As Image = Image.FromFile(Path.Combine(Dir, "bild.bmp"))
             Assert.Equal(Imaging.ImageFormat.Bmp.Guid, img.RawFormat.Guid)
             Assert.Equal(f.Editor.Size, img.Size)
