@@ -176,6 +176,7 @@ End Function
 Public Sub initSpracherkennung()
     If (Engine Is Nothing) Then Return
 
+    Dim paused As Boolean = False
     Try
 
 
@@ -197,6 +198,7 @@ Public Sub initSpracherkennung()
         End If
         ' Recognition is paused while the grammar is replaced and resumed at the end.
         rContext.Pause()
+        paused = True
 
         If useGrammerFile Then
             Dim grammarFile As String
@@ -243,9 +245,10 @@ Public Sub initSpracherkennung()
         Engine.TheEar.Grammar = grammar
 
         grammar.DictationSetState(SpeechLib.SpeechRuleState.SGDSActive)
-        rContext.Resume()
     Catch ex As Exception
     If (_debug) Then Console.Out.WriteLine(ex.ToString)
+    Finally
+        If paused Then Engine.TheEar.RecoContext.Resume()
     End Try
 End Sub
 Public Sub resetSpracherkennung()

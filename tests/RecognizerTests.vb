@@ -37,5 +37,9 @@ Public Class RecognizerTests
         frage.initSpracherkennung()
         Assert.False(engine.TheEar.RecoContext.Paused)
         Assert.Equal({"licht an", "licht aus"}, CType(engine.TheEar.Grammar, SpeechLib.SpeechRecoGrammar).RuleList(0).Phrases)
+        ' A net named without its folder has no grammar beside it; recognition goes on all the same.
+        engine.FileName = "erkenner.ped"
+        frage.initSpracherkennung()
+        Assert.False(engine.TheEar.RecoContext.Paused)
     End Sub
 End Class
