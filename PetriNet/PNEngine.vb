@@ -621,7 +621,7 @@ Public Class PNEngine
 
         Catch ex As Exception
             If _debug Then Console.Out.WriteLine(ex.ToString)
-
+            Throw
         End Try
     End Sub
 

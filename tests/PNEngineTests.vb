@@ -34,6 +34,9 @@ Public Class PNEngineTests
         Assert.Equal("licht an", slot.Command)
         Assert.Equal(3000, CType(copy.getTransition("frage"), PNSpracherkenner).Timeout)
         Assert.Same(copy.getStelle("start"), copy.getVerbindung("V1").StartElement)
+        ' A write that fails, as on a full medium, reaches the caller.
+        Dim full As New System.Xml.XmlTextWriter(New MemoryStream(New Byte(99) {}), Nothing)
+        Assert.Throws(Of NotSupportedException)(Sub() engine.saveToStream(full))
     End Sub
 
     <Fact>
